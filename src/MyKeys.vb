@@ -4,6 +4,7 @@ Friend Class MyKeys
     Public Property AZStorageName As String
     Public Property AZBlobConainer As String
     Public Property AZKey As String
+    Public Property AZBlobEndpoint As String
 
     Public Property BingMapsKey As String
     Public Property TranslateKey As String
@@ -15,6 +16,7 @@ Friend Class MyKeys
         writer.WriteEncrypted("AZStorageName", AZStorageName)
         writer.WriteEncrypted("AZBlobConainer", AZBlobConainer)
         writer.WriteEncrypted("AZKey", AZKey)
+        writer.WriteEncrypted("AZBlobEndpoint", AZBlobEndpoint)
 
         writer.WriteEncrypted("BingMapsKey", BingMapsKey)
         writer.WriteEncrypted("TranslateKey", TranslateKey)
@@ -27,6 +29,7 @@ Friend Class MyKeys
         AZStorageName = reader.ReadEncrypted("AZStorageName", "")
         AZBlobConainer = reader.ReadEncrypted("AZBlobConainer", "")
         AZKey = reader.ReadEncrypted("AZKey", "")
+        AZBlobEndpoint = reader.ReadEncrypted("AZBlobEndpoint", "")
 
         BingMapsKey = reader.ReadEncrypted("BingMapsKey", "")
         TranslateKey = reader.ReadEncrypted("TranslateKey", "")

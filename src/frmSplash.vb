@@ -141,10 +141,18 @@ Public Class frmSplash
         End Try
     End Sub
 
+    ' The public Azure endpoint, unless Keys.xml names another blob endpoint.
+    Private Shared Function StorageAccount(creds As StorageCredentials) As CloudStorageAccount
+        If String.IsNullOrEmpty(mKeys.AZBlobEndpoint) Then
+            Return New CloudStorageAccount(creds, True)
+        End If
+        Return New CloudStorageAccount(creds, New Uri(mKeys.AZBlobEndpoint), Nothing, Nothing, Nothing)
+    End Function
+
     Private Shared Function BPFileDate(ByVal d As Date) As Date
         Try
             Dim creds As StorageCredentials = New StorageCredentials(mKeys.AZStorageName, mKeys.AZKey)
-            Dim account As CloudStorageAccount = New CloudStorageAccount(creds, True)
+            Dim account As CloudStorageAccount = StorageAccount(creds)
             Dim blobClient As CloudBlobClient = account.CreateCloudBlobClient()
             Dim bpblob As CloudBlockBlob = blobClient.GetContainerReference(mKeys.AZBlobConainer).GetBlockBlobReference("bp.zip")
             bpblob.FetchAttributes()
@@ -157,7 +165,7 @@ Public Class frmSplash
     Private Shared Function Download() As Boolean
         Try
             Dim creds As StorageCredentials = New StorageCredentials(mKeys.AZStorageName, mKeys.AZKey)
-            Dim account As CloudStorageAccount = New CloudStorageAccount(creds, True)
+            Dim account As CloudStorageAccount = StorageAccount(creds)
             Dim blobClient As CloudBlobClient = account.CreateCloudBlobClient()
             Dim bpblob As CloudBlockBlob = blobClient.GetContainerReference(mKeys.AZBlobConainer).GetBlockBlobReference("bp.zip")
 
