@@ -49,7 +49,7 @@ Public MustInherit Class InWorkingFolder
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = mPrevious
         Directory.Delete(Folder, True)
     End Sub
