@@ -23,7 +23,7 @@ if [ -z "${DISPLAY:-}" ]; then
   Xvfb :$display -screen 0 1280x800x24 -nolisten tcp & pids+=($!)
   export DISPLAY=:$display
   echo "Xvfb display: $DISPLAY"
-  sleep 1
+  for _ in $(seq 100); do [ -S /tmp/.X11-unix/X$display ] && break; sleep 0.2; done
 fi
 mkdir -p run
 if [ "${1:-}" = start ]; then storage=(--location run/azurite); else storage=(--inMemoryPersistence); fi
