@@ -9,7 +9,7 @@ cd "$root"
 
 if ! command -v mono >/dev/null || ! command -v Xvfb >/dev/null; then
   apt-get update
-  DEBIAN_FRONTEND=noninteractive apt-get install -y --no-install-recommends mono-devel libgdiplus xvfb xauth
+  DEBIAN_FRONTEND=noninteractive apt-get install -y mono-devel libgdiplus xvfb
 fi
 [ -d stubs/node_modules ] || (cd stubs && npm ci)
 
