@@ -18,12 +18,12 @@ Public Class SplashTests
     Private ReadOnly mBlob As CloudBlockBlob
 
     Public Sub New()
-        Dim account As New CloudStorageAccount(New StorageCredentials(SplashTests.Account, AccountKey), New Uri(Endpoint), Nothing, Nothing, Nothing)
-        mContainer = account.CreateCloudBlobClient().GetContainerReference("bp" & Guid.NewGuid().ToString("N"))
+        Dim storage As New CloudStorageAccount(New StorageCredentials(Account, AccountKey), New Uri(Endpoint), Nothing, Nothing, Nothing)
+        mContainer = storage.CreateCloudBlobClient().GetContainerReference("bp" & Guid.NewGuid().ToString("N"))
         mContainer.Create()
         mBlob = mContainer.GetBlockBlobReference("bp.zip")
         Dim keys As New MyKeys With {.SettingsPath = mKeysFile, .EncryptionKey = "<ENCRYPTION_KEY>",
-            .AZStorageName = SplashTests.Account, .AZKey = AccountKey, .AZBlobConainer = mContainer.Name, .AZBlobEndpoint = Endpoint}
+            .AZStorageName = Account, .AZKey = AccountKey, .AZBlobConainer = mContainer.Name, .AZBlobEndpoint = Endpoint}
         keys.Save()
     End Sub
 
