@@ -17,15 +17,14 @@ export PATH="$root/stubs:$PATH"
 pids=()
 # Azurite closes on the first signal but stays until the second.
 trap 'kill "${pids[@]}" 2>/dev/null; sleep 1; kill -9 "${pids[@]}" 2>/dev/null || true' EXIT
-if [ -z "${DISPLAY:-}" ]; then
-  display=99
-  while [ -e /tmp/.X$display-lock ]; do display=$((display + 1)); done
-  Xvfb :$display -screen 0 1280x800x24 -nolisten tcp & pids+=($!)
-  export DISPLAY=:$display
-  echo "Xvfb display: $DISPLAY"
-  for _ in $(seq 100); do [ -S /tmp/.X11-unix/X$display ] && break; sleep 0.2; done
-fi
 mkdir -p run
+if [ -z "${DISPLAY:-}" ]; then
+  # Xvfb takes a free display and writes its number once it is ready.
+  Xvfb -displayfd 3 -screen 0 1280x800x24 -nolisten tcp 3>run/display & pids+=($!)
+  for _ in $(seq 100); do [ -s run/display ] && break; sleep 0.2; done
+  export DISPLAY=:$(cat run/display)
+  echo "Xvfb display: $DISPLAY"
+fi
 if [ "${1:-}" = start ]; then storage=(--location run/azurite); else storage=(--inMemoryPersistence); fi
 stubs/node_modules/.bin/azurite-blob --blobHost 127.0.0.1 --blobPort 10000 --skipApiVersionCheck --silent "${storage[@]}" & pids+=($!)
 for _ in $(seq 100); do (exec 3<>/dev/tcp/127.0.0.1/10000) 2>/dev/null && break; sleep 0.2; done
