@@ -19,9 +19,8 @@ Public MustInherit Class InWorkingFolder
     ' Runs forms the way the program does: on one thread of their own, kept for every test, with
     ' the Windows Forms synchronization context rather than xunit's.
     Private Shared ReadOnly UiWork As New Concurrent.BlockingCollection(Of Action)
-    Private Shared ReadOnly UiThread As Thread = StartUiThread()
 
-    Private Shared Function StartUiThread() As Thread
+    Shared Sub New()
         Dim ui As New Thread(Sub()
                                  For Each work In UiWork.GetConsumingEnumerable()
                                      work()
@@ -30,8 +29,7 @@ Public MustInherit Class InWorkingFolder
         ui.IsBackground = True
         ui.SetApartmentState(ApartmentState.STA)
         ui.Start()
-        Return ui
-    End Function
+    End Sub
 
     Protected Shared Sub RunUi(action As Action)
         Dim failure As Exception = Nothing
