@@ -13,7 +13,9 @@ Module Module1
         If Not (oBtn Is Nothing) Then
             Dim oButton As System.Windows.Forms.Button = TryCast(oBtn, Button)
             Dim oRadio As System.Windows.Forms.RadioButton = TryCast(oBtn, RadioButton)
-            e.Graphics.FillRectangle(New SolidBrush(oBtn.BackColor), oBtn.ClientRectangle)
+            Dim backBrush As SolidBrush = New SolidBrush(oBtn.BackColor)
+            e.Graphics.FillRectangle(backBrush, oBtn.ClientRectangle)
+            backBrush.Dispose()
             Dim x As Integer = CInt(oBtn.Width / 2) - 16
             Dim y As Integer = CInt(oBtn.Height / 2) - 16
             If Not oButton Is Nothing Then
@@ -46,10 +48,14 @@ Module Module1
                     ElseIf oBtn.Text = "Restart" AndAlso oBtn.Parent.Name = "pnlBanner" Then
                         foreColor = System.Drawing.Color.Maroon
                     End If
-                    e.Graphics.DrawString(oBtn.Text, oBtn.Font, New SolidBrush(foreColor), oBtn.ClientRectangle, s)
+                    Dim textBrush As SolidBrush = New SolidBrush(foreColor)
+                    e.Graphics.DrawString(oBtn.Text, oBtn.Font, textBrush, oBtn.ClientRectangle, s)
+                    textBrush.Dispose()
                 End If
                 If bTopBorder = True Then
-                    e.Graphics.DrawRectangle(New Pen(Brushes.White, 3), oButton.ClientRectangle.X, oButton.ClientRectangle.Y, oButton.ClientRectangle.Width - 1, oButton.ClientRectangle.Height - 1)
+                    Dim topPen As Pen = New Pen(Brushes.White, 3)
+                    e.Graphics.DrawRectangle(topPen, oButton.ClientRectangle.X, oButton.ClientRectangle.Y, oButton.ClientRectangle.Width - 1, oButton.ClientRectangle.Height - 1)
+                    topPen.Dispose()
                     e.Graphics.DrawLine(Pens.White, 0, 0, 2, 2)
                     e.Graphics.DrawLine(Pens.White, oButton.ClientRectangle.Width, 0, oButton.ClientRectangle.Width - 3, 2)
                     e.Graphics.DrawLine(Pens.White, 0, oButton.ClientRectangle.Height, 2, oButton.ClientRectangle.Height - 3)
@@ -79,7 +85,9 @@ Module Module1
         On Error Resume Next
         If (oBtn Is Nothing) Then Exit Sub
         Dim oButton As System.Windows.Forms.Button = TryCast(oBtn, Button)
-        e.Graphics.FillRectangle(New SolidBrush(oBtn.BackColor), oBtn.ClientRectangle)
+        Dim backBrush As SolidBrush = New SolidBrush(oBtn.BackColor)
+        e.Graphics.FillRectangle(backBrush, oBtn.ClientRectangle)
+        backBrush.Dispose()
         Dim x As Integer = CInt(oBtn.Width / 2) - 16
         Dim y As Integer = CInt(oBtn.Height / 2) - 16
         If Not oButton Is Nothing Then
@@ -115,16 +123,20 @@ Module Module1
                         bDrawTopBorder = True
                         foreColor = Color.White
                     End If
+                    Dim textBrush As SolidBrush = New SolidBrush(foreColor)
                     If oButton.Text = "Admin" Then
-                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, New SolidBrush(foreColor), CSng(34), y + 7)
+                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, textBrush, CSng(34), y + 7)
                     Else
-                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, New SolidBrush(foreColor), CSng(38), y + 7)
+                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, textBrush, CSng(38), y + 7)
                     End If
+                    textBrush.Dispose()
 
                 End If
             End If
             If bDrawTopBorder = True Then
-                e.Graphics.DrawRectangle(New Pen(Brushes.White, 3), oButton.ClientRectangle.X, oButton.ClientRectangle.Y, oButton.ClientRectangle.Width - 1, oButton.ClientRectangle.Height - 1)
+                Dim topPen As Pen = New Pen(Brushes.White, 3)
+                e.Graphics.DrawRectangle(topPen, oButton.ClientRectangle.X, oButton.ClientRectangle.Y, oButton.ClientRectangle.Width - 1, oButton.ClientRectangle.Height - 1)
+                topPen.Dispose()
                 e.Graphics.DrawLine(Pens.White, 0, 0, 2, 2)
                 e.Graphics.DrawLine(Pens.White, oButton.ClientRectangle.Width, 0, oButton.ClientRectangle.Width - 3, 2)
                 e.Graphics.DrawLine(Pens.White, 0, oButton.ClientRectangle.Height, 2, oButton.ClientRectangle.Height - 3)

@@ -156,7 +156,7 @@ Public Class frmSplash
             Dim blobClient As CloudBlobClient = account.CreateCloudBlobClient()
             Dim bpblob As CloudBlockBlob = blobClient.GetContainerReference(mKeys.AZBlobConainer).GetBlockBlobReference("bp.zip")
             bpblob.FetchAttributes()
-            d = CDate(Format(bpblob.Properties.LastModified.Value.ToLocalTime.DateTime, "MM/dd/yyyy hh:mm:ss tt"))
+            d = CDate(Format(bpblob.Properties.LastModified.Value.ToLocalTime.DateTime, "yyyy-MM-dd HH:mm:ss"))
         Catch ex As Exception
         End Try
         Return d
@@ -182,6 +182,9 @@ Public Class frmSplash
                 End If
                 For Each sFile As String In Directory.GetFiles("C:\BrewPOS\BP")
                     File.Delete(sFile)
+                Next
+                For Each sDir As String In Directory.GetDirectories("C:\BrewPOS\BP")
+                    Directory.Delete(sDir, True)
                 Next
             End If
 

@@ -1,5 +1,7 @@
+Imports System.Globalization
 Imports System.IO
 Imports System.IO.Compression
+Imports System.Threading
 Imports Microsoft.WindowsAzure.Storage
 Imports Microsoft.WindowsAzure.Storage.Auth
 Imports Microsoft.WindowsAzure.Storage.Blob
@@ -42,22 +44,29 @@ Public Class SplashTests
         Return splash
     End Function
 
-    <Fact>
-    Public Sub NewBlobIsUnpackedOnceAndLaunched()
+    ' Uploads bp.zip with these files, each holding its own name.
+    Private Sub UploadZip(ParamArray names As String())
         Using zip As New MemoryStream
             Using archive As New ZipArchive(zip, ZipArchiveMode.Create, True)
-                Using writer As New StreamWriter(archive.CreateEntry("BrewPOS.exe").Open())
-                    writer.Write("point of sale")
-                End Using
+                For Each name In names
+                    Using writer As New StreamWriter(archive.CreateEntry(name).Open())
+                        writer.Write(name)
+                    End Using
+                Next
             End Using
             mBlob.UploadFromByteArray(zip.ToArray(), 0, CInt(zip.Length))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewBlobIsUnpackedOnceAndLaunched()
+        UploadZip("BrewPOS.exe")
         Directory.CreateDirectory("C:\BrewPOS\BPCache")
         File.WriteAllText(Path.Combine("C:\BrewPOS\BPCache", "order.tmp"), "left over")
 
         ShowSplash()
 
-        Assert.Equal("point of sale", File.ReadAllText(Path.Combine("C:\BrewPOS\BP", "BrewPOS.exe")))
+        Assert.Equal("BrewPOS.exe", File.ReadAllText(Path.Combine("C:\BrewPOS\BP", "BrewPOS.exe")))
         Assert.Empty(Directory.GetFiles("C:\BrewPOS\BPCache"))
         mBlob.FetchAttributes()
         Assert.Equal(mBlob.Properties.LastModified.Value.LocalDateTime, CDate(File.ReadAllText("C:\BrewPOS\lastupd.txt")))
@@ -65,6 +74,38 @@ Public Class SplashTests
         File.Delete("C:\BrewPOS\bp.zip")
         ShowSplash()
         Assert.False(File.Exists("C:\BrewPOS\bp.zip"), "the same blob was downloaded again")
+    End Sub
+
+    <Fact>
+    Public Sub UpdateReplacesAnEarlierVersionWithSubfolders()
+        Dim earlier As String = Path.Combine("C:\BrewPOS\BP", "tools", "helper.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(earlier))
+        File.WriteAllText(earlier, "earlier version")
+        UploadZip("BrewPOS.exe", "tools/helper.txt")
+
+        ShowSplash()
+
+        Assert.Equal("tools/helper.txt", File.ReadAllText(earlier))
+    End Sub
+
+    <Fact>
+    Public Sub BlobDateIsKeptWhereTheDayComesBeforeTheMonth()
+        UploadZip("BrewPOS.exe")
+        Dim dayFirst As New CultureInfo("en-GB")
+        RunUi(Sub()
+                  Dim previous As CultureInfo = Thread.CurrentThread.CurrentCulture
+                  Thread.CurrentThread.CurrentCulture = dayFirst
+                  CultureInfo.DefaultThreadCurrentCulture = dayFirst
+                  Try
+                      Call New frmSplash().ShowDialog()
+                  Finally
+                      CultureInfo.DefaultThreadCurrentCulture = Nothing
+                      Thread.CurrentThread.CurrentCulture = previous
+                  End Try
+              End Sub)
+
+        mBlob.FetchAttributes()
+        Assert.Equal(mBlob.Properties.LastModified.Value.LocalDateTime, Date.Parse(File.ReadAllText("C:\BrewPOS\lastupd.txt"), dayFirst))
     End Sub
 
     <Fact>
