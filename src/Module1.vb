@@ -3,7 +3,7 @@ Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 
 Module Module1
-    Public gColorSteelBlue As Color = Color.steelblue
+    Public gColorSteelBlue As Color = Color.SteelBlue
     Public gColorBrewBlue As Color = Color.FromArgb(41, 57, 85)
     Public gColorDisabled As Color = Color.FromArgb(226, 226, 226)
     Private moBtnFore As Color = Color.Black
@@ -192,7 +192,7 @@ Module Module1
         Dim oBtn As Button = sender
         If Not oBtn Is Nothing Then
             oBtn.ForeColor = moBtnFore
-            If oBtn.enabled = True Then
+            If oBtn.Enabled = True Then
                 oBtn.BackColor = moBtnBack
             Else
                 oBtn.BackColor = gColorDisabled

@@ -86,9 +86,9 @@ Partial Class frmSplash
         Me.Text = "Form1"
         CType(Me.picSpin, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
-        Me.PerformLayout
+        Me.PerformLayout()
 
-End Sub
+    End Sub
     Friend WithEvents lblUpdating As System.Windows.Forms.Label
     Friend WithEvents picSpin As System.Windows.Forms.PictureBox
     Friend WithEvents bwDownload As System.ComponentModel.BackgroundWorker

@@ -4,7 +4,7 @@ Imports Microsoft.WindowsAzure.Storage
 Imports Microsoft.WindowsAzure.Storage.Auth
 Imports Microsoft.WindowsAzure.Storage.Blob
 Imports System.IO
-Imports System.io.compression
+Imports System.IO.Compression
 Imports System.Windows.Forms
 
 Public Class frmSplash
@@ -201,8 +201,8 @@ Public Class frmSplash
 
     Private Sub frmSplash_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         On Error Resume Next
-        If bwDownload.isBusy() Then
-            bwDownload.cancelAsync()
+        If bwDownload.IsBusy Then
+            bwDownload.CancelAsync()
         End If
     End Sub
 
