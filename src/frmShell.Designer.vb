@@ -23,7 +23,7 @@ Partial Class frmShell
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim ComponentResourceManager As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmShell))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmShell))
         Me.picSmallLogo = New System.Windows.Forms.PictureBox()
         Me.btnRestart = New System.Windows.Forms.Button()
         Me.btnExit = New System.Windows.Forms.Button()
@@ -43,7 +43,7 @@ Partial Class frmShell
         'picSmallLogo
         '
         Me.picSmallLogo.BackColor = System.Drawing.Color.Transparent
-        Me.picSmallLogo.BackgroundImage = CType(ComponentResourceManager.GetObject("picSmallLogo.BackgroundImage"), System.Drawing.Image)
+        Me.picSmallLogo.BackgroundImage = CType(resources.GetObject("picSmallLogo.BackgroundImage"), System.Drawing.Image)
         Me.picSmallLogo.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.picSmallLogo.InitialImage = Nothing
         Me.picSmallLogo.Location = New System.Drawing.Point(9, 12)
@@ -106,7 +106,7 @@ Partial Class frmShell
         'picX
         '
         Me.picX.BackColor = System.Drawing.Color.Transparent
-        Me.picX.BackgroundImage = CType(ComponentResourceManager.GetObject("picX.BackgroundImage"), System.Drawing.Image)
+        Me.picX.BackgroundImage = CType(resources.GetObject("picX.BackgroundImage"), System.Drawing.Image)
         Me.picX.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.picX.InitialImage = Nothing
         Me.picX.Location = New System.Drawing.Point(126, 18)

@@ -80,7 +80,7 @@ Public Class frmShell
 
     End Sub
 
-    Private Sub me_Resize(sender As Object, e As EventArgs) Handles Me.Resize
+    Private Sub frmShell_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
         On Error Resume Next
 

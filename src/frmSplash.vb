@@ -9,7 +9,7 @@ Imports System.Windows.Forms
 
 Public Class frmSplash
     Private Shared mKeys As MyKeys
-    Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub frmSplash_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Try
             mKeys = New MyKeys
             mKeys.SettingsPath = System.IO.Path.Combine(Application.StartupPath, "Keys.xml")
@@ -23,8 +23,8 @@ Public Class frmSplash
     Private Sub LaunchIt()
         picSpin.Refresh()
         Try
-            For Each oThing In Process.GetProcessesByName("BrewPOS")
-                oThing.Kill()
+            For Each oProcess In Process.GetProcessesByName("BrewPOS")
+                oProcess.Kill()
             Next
         Catch ex As Exception
         End Try
