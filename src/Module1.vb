@@ -24,7 +24,7 @@ Module Module1
                 End If
                 If Not oButton.Tag Is Nothing AndAlso (oButton.Tag.ToString().StartsWith("TL_") = True Or oButton.Tag.ToString().StartsWith("Kbd_") = True) Then
                     Dim pic As Bitmap = GetImg(oButton.Tag.ToString())
-                    If Not (pic Is Nothing) = True Then
+                    If Not pic Is Nothing Then
                         x = CInt((oBtn.Width / 2) - (pic.Width / 2))
                         y = CInt((oBtn.Height / 2) - (pic.Height / 2))
 
@@ -94,7 +94,7 @@ Module Module1
             Dim bDrawTopBorder As Boolean
             If Not oButton.Tag Is Nothing AndAlso (oButton.Tag.ToString().StartsWith("TL_") = True Or oButton.Tag.ToString().StartsWith("Kbd_") = True) Then
                 Dim pic As Bitmap = GetImg(oButton.Tag.ToString())
-                If pic Is Nothing = False Then
+                If Not pic Is Nothing Then
                     x = CInt((oBtn.Width / 2) - (pic.Width / 2))
                     y = CInt((oBtn.Height / 2) - (pic.Height / 2))
                     x = 5
@@ -125,9 +125,9 @@ Module Module1
                     End If
                     Dim textBrush As SolidBrush = New SolidBrush(foreColor)
                     If oButton.Text = "Admin" Then
-                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, textBrush, CSng(34), y + 7)
+                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, textBrush, 34, y + 7)
                     Else
-                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, textBrush, CSng(38), y + 7)
+                        e.Graphics.DrawString(oBtn.Text, oBtn.Font, textBrush, 38, y + 7)
                     End If
                     textBrush.Dispose()
 

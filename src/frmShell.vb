@@ -38,8 +38,7 @@ Public Class frmShell
 
     Private Sub frmShell_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
-        Dim rc As Rectangle = System.Windows.Forms.Screen.PrimaryScreen.Bounds
-        Me.Width = rc.Width   'Force full screen width
+        Me.Width = Screen.PrimaryScreen.Bounds.Width   'Force full screen width
 
         If My.Settings.Top Then  'Set start location for toolbar
             mnuBottom.Checked = False
@@ -137,9 +136,7 @@ Public Class frmShell
 
         Dim rc As Rectangle = Me.ClientRectangle
 
-        Dim cStart As Color = gColorBrewBlue
-        Dim cEnd As Color = gColorSteelBlue
-        Dim lg As New LinearGradientBrush(rc, cStart, cEnd, LinearGradientMode.Horizontal)
+        Dim lg As New LinearGradientBrush(rc, gColorBrewBlue, gColorSteelBlue, LinearGradientMode.Horizontal)
         e.Graphics.FillRectangle(lg, rc)
         lg.Dispose()
 

@@ -117,8 +117,7 @@ Public Class frmSplash
     Private Shared Sub DeleteLocalCache()
         Try
             If Directory.Exists("C:\BrewPOS") Then
-                Dim sDir As String = "C:\BrewPOS"
-                sDir = "C:\BrewPOS\BPCache"
+                Dim sDir As String = "C:\BrewPOS\BPCache"
                 If Directory.Exists(sDir) Then
                     For Each sFile As String In Directory.GetFiles(sDir)
                         File.Delete(sFile)
