@@ -29,8 +29,7 @@ Public Class frmShell
         If My.Settings.Top Then
             Me.Top = 0
         Else
-            ' The working area leaves out the taskbar; with a 1040-pixel working area and a
-            ' 56-pixel form, Top is 984.
+            ' The working area leaves out the taskbar.
             Me.Top = Screen.PrimaryScreen.WorkingArea.Height - Me.Height
         End If
 
@@ -83,8 +82,7 @@ Public Class frmShell
 
         On Error Resume Next
 
-        ' Keeps Restart 4 pixels from the right edge; at width 1920 with a 100-pixel button, Left
-        ' is 1816.
+        ' Keeps Restart 4 pixels from the right edge.
         btnRestart.Left = Me.Width - (btnRestart.Width + 4)
         btnAdmin.Left = btnBP.Left + btnBP.Width + 6
 
