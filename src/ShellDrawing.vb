@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Drawing.Drawing2D
 Imports System.Windows.Forms
 
-Module Module1
+Module ShellDrawing
     Public gColorSteelBlue As Color = Color.SteelBlue
     Public gColorBrewBlue As Color = Color.FromArgb(41, 57, 85)
     Public gColorDisabled As Color = Color.FromArgb(226, 226, 226)
